@@ -1,0 +1,167 @@
+Imports VelmeNex.StrataFrame.Business
+Imports System.ComponentModel.Design
+Imports DevExpress
+Imports VelmeNex.StrataFrame.UI.Windows.Forms
+
+''' <summary>
+''' Binds a DevExpress ColorEdit to a business object field, using its Color property by default. It
+''' has no fallback to the form's primary business object, so binding needs BusinessObject to be
+''' assigned.
+''' </summary>
+Public Class ColorEdit
+    Inherits DevExpress.XtraEditors.ColorEdit
+    Implements IBusinessBindable
+
+#Region " Member Variables "
+    Private _BusinessObject As BusinessLayer
+    Private _BindingField As String = ""
+    Private _BindingFormat As String = ""
+    ''' <summary>
+    ''' This must name a property of the control. A value such as "Text" would bind the displayed
+    ''' text instead of the selected color.
+    ''' </summary>
+    Private _BindingProperty As String = "Color"
+    Private _IgnoreManageUIReadOnlyState As Boolean = False
+
+    'Implements the ControlUpdateMode and DataSourceUpdateMode properties
+    Private _BindingUpdateMode As DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
+    Private _ControlSourceUpdateMode As ControlUpdateMode = ControlUpdateMode.OnPropertyChanged
+
+#End Region
+
+#Region "Additional Binding Properties"
+
+    Public Property ControlSourceUpdateMode() As ControlUpdateMode Implements IBusinessBindable.ControlSourceUpdateMode
+        Get
+            Return Me._ControlSourceUpdateMode
+        End Get
+        Set(ByVal Value As ControlUpdateMode)
+            Me._ControlSourceUpdateMode = Value
+        End Set
+    End Property
+
+    <System.ComponentModel.Description("Determines how the data source will be updated from the interaction with the control."), _
+       System.ComponentModel.Category("StrataFrame: Framework Settings")> _
+    Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
+        Get
+            Return Me._BindingUpdateMode
+        End Get
+        Set(ByVal Value As DataSourceUpdateMode)
+            Me._BindingUpdateMode = Value
+        End Set
+    End Property
+
+#End Region
+
+#Region " Implementation of IBoundControl "
+
+    ''' <summary>
+    ''' A non-editable binding disables the control, so the color dropdown cannot be opened either.
+    ''' </summary>
+    Public Property BindingEditable() As Boolean Implements IBusinessBindable.BindingEditable
+        Get
+            Return Me.Enabled
+        End Get
+        Set(ByVal Value As Boolean)
+            Me.Enabled = Value
+        End Set
+    End Property
+
+    Public Property BindingField() As String Implements IBusinessBindable.BindingField
+        Get
+            Return Me._BindingField
+        End Get
+        Set(ByVal Value As String)
+            Me._BindingField = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' The value is stored in a BusinessLayer field, so a BusinessLayerBase that is not a
+    ''' BusinessLayer throws InvalidCastException on assignment.
+    ''' </summary>
+    Public Property BusinessObject() As Business.BusinessLayerBase Implements IBusinessBindable.BusinessObject
+        Get
+            Return Me._BusinessObject
+        End Get
+        Set(ByVal Value As Business.BusinessLayerBase)
+            ' Only a non-Nothing value assigned outside the designer is registered with the
+            ' business object. Nothing here removes the control from an object assigned earlier.
+            If Not Me.DesignMode AndAlso Not Value Is Nothing Then Value.AddToListOfBoundControls(Me)
+            Me._BusinessObject = Value
+        End Set
+    End Property
+
+    Public Property BindingProperty() As String Implements IBusinessBindable.BindingProperty
+        Get
+            Return Me._BindingProperty
+        End Get
+        Set(ByVal Value As String)
+            Me._BindingProperty = Value
+        End Set
+    End Property
+
+    <System.ComponentModel.DefaultValue(False), _
+     System.ComponentModel.Description("The property on this control to which the data is bound."), _
+     System.ComponentModel.Category("StrataFrame: Framework Settings"), _
+     System.ComponentModel.Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", _
+         GetType(System.Drawing.Design.UITypeEditor))> _
+     Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
+        Get
+            Return Me._IgnoreManageUIReadOnlyState
+        End Get
+        Set(ByVal Value As Boolean)
+            Me._IgnoreManageUIReadOnlyState = Value
+        End Set
+    End Property
+
+    Public Property BindingFormat() As String Implements IBusinessBindable.BindingFormat
+        Get
+            Return Me._BindingFormat
+        End Get
+        Set(ByVal Value As String)
+            Me._BindingFormat = Value
+        End Set
+    End Property
+
+#Region " BindingUpdateMode "
+
+    ''' <summary>
+    ''' Compares against the field's initial value. If the default changes, update this and the
+    ''' reset together.
+    ''' </summary>
+    Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+        Return Me._BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged
+    End Function
+
+    Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+        Me._BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
+    End Sub
+
+#End Region
+
+#Region " ControlSourceUpdateMode "
+
+    Private Sub ResetControlSourceUpdateMode()
+        Me._ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
+    End Sub
+
+    Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
+        Return Me._ControlSourceUpdateMode <> ControlUpdateMode.OnPropertyChanged
+    End Function
+
+#End Region
+
+    ''' <summary>
+    ''' The designer writes the assignment only when an object is set. Resetting clears it.
+    ''' </summary>
+    Private Function ShouldSerializeBusinessObject() As Boolean
+        Return Not Me._BusinessObject Is Nothing
+    End Function
+
+    Private Sub ResetBusinessObject()
+        Me._BusinessObject = Nothing
+    End Sub
+#End Region
+
+End Class

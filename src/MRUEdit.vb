@@ -1,0 +1,217 @@
+Imports System.ComponentModel.Design
+Imports System.ComponentModel
+Imports VelmeNex.StrataFrame.Business
+
+
+'''<summary>A DevExpress MRUEdit that is capable of declaratively binding to objects.</summary>
+Public Class MRUEdit
+	Inherits DevExpress.XtraEditors.MRUEdit
+	Implements IBusinessBindable, IInitializeBusinessObject
+
+#Region "Field Members:"
+
+	''' <summary>
+	''' The setter casts to BusinessLayer, so this field holds a BusinessLayer or Nothing.
+	''' </summary>
+	Private _BusinessObject As BusinessLayer
+	Private _BindingField As String = ""
+	Private _BindingFormat As String = ""
+	''' <summary>
+	''' The binding targets Text unless another property name is set.
+	''' </summary>
+	Private _BindingProperty As String = "Text"
+	Private _IgnoreManageUIReadOnlyState As Boolean = False
+	''' <summary>
+	''' These defaults must match the ones used by the Reset and ShouldSerialize methods.
+	''' </summary>
+	Private _BindingUpdateMode As DataSourceUpdateMode = DataSourceUpdateMode.OnPropertyChanged
+	Private _ControlSourceUpdateMode As ControlUpdateMode = ControlUpdateMode.OnPropertyChanged
+	''' <summary>
+	''' Set by the first BusinessObject read, even when defaulting threw.
+	''' </summary>
+	Private _BusinessObjectEvaluated As Boolean = False
+
+#End Region
+
+#Region "Property Implementations"
+
+	Public Property ControlSourceUpdateMode() As ControlUpdateMode Implements IBusinessBindable.ControlSourceUpdateMode
+		Get
+			Return _ControlSourceUpdateMode
+		End Get
+		Set(ByVal Value As ControlUpdateMode)
+			_ControlSourceUpdateMode = Value
+		End Set
+	End Property
+
+#End Region
+#Region "Property defaults"
+
+	<Category("StrataFrame: Framework Settings")> _
+	<Description("Determines how the data source will be updated from the interaction with the control.")> _
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+		Get
+			Return _BindingUpdateMode
+		End Get
+		Set(ByVal Value As DataSourceUpdateMode)
+			_BindingUpdateMode = Value
+		End Set
+	End Property
+
+	<Browsable(False)> _
+	Public Property BindingEditable() As Boolean Implements IBusinessBindable.BindingEditable
+		Get
+			' A non-editable control is disabled, so it also cannot take focus.
+			Return Me.Enabled
+		End Get
+		Set(ByVal Value As Boolean)
+			Me.Enabled = Value
+		End Set
+	End Property
+
+#End Region
+#Region "Property Implementations"
+
+
+	<Browsable(False)> _
+	Public Property BindingField() As String Implements IBusinessBindable.BindingField
+		Get
+			Return _BindingField
+		End Get
+		Set(ByVal Value As String)
+			_BindingField = Value
+		End Set
+	End Property
+
+	'''<exclude />
+	<Browsable(False)> _
+	Public Property BusinessObject() As BusinessLayerBase Implements IBusinessBindable.BusinessObject, IInitializeBusinessObject.BusinessObject
+		Get
+			'This is to get around a problems with the order designer code is generated.
+			If (Not _BusinessObjectEvaluated) Then
+				' Setting the flag first means a call that throws is not retried.
+				_BusinessObjectEvaluated = True
+				Try
+					' With no site, GetService gives Nothing, so the host passed may be
+					' Nothing.
+					VelmeNex.StrataFrame.Business.BusinessBasics.DefaultBusinessObjectToFormPrimary(Me.DesignMode, _BusinessObject, CType(Me.GetService(GetType(IDesignerHost)), System.ComponentModel.Design.IDesignerHost))
+				Catch ex As System.Exception
+					'This may swallow exceptions caused by code generated form issues.
+				End Try
+			End If
+			' This may be Nothing when none was set and defaulting supplied none.
+			Return _BusinessObject
+		End Get
+		Set(ByVal Value As BusinessLayerBase)
+			' The control registers only at run time and only for a non-Nothing value.
+			If Not (Me.DesignMode) AndAlso Value IsNot Nothing Then
+				'Add this control to the list of controls to bind to when the primary is set.
+				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
+			End If
+			' A BusinessLayerBase that is not a BusinessLayer fails this cast.
+			_BusinessObject = CType(Value, BusinessLayer)
+		End Set
+	End Property
+
+
+	<Browsable(False)> _
+	Public Property BindingProperty() As String Implements IBusinessBindable.BindingProperty
+		Get
+			Return _BindingProperty
+		End Get
+		Set(ByVal Value As String)
+			_BindingProperty = Value
+		End Set
+	End Property
+	
+	''' <summary>
+	''' DefaultValue must equal the field initializer so the default is not written to designer
+	''' code.
+	''' </summary>
+	<Description("The property on this control to which the data is bound.")> _
+	<Category("StrataFrame: Framework Settings")> _
+	<DefaultValue(False)> _
+	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
+	Public Property IgnoreManageUIReadOnlyState() As Boolean
+		Get
+			Return _IgnoreManageUIReadOnlyState
+		End Get
+		Set(ByVal Value As Boolean)
+			_IgnoreManageUIReadOnlyState = Value
+		End Set
+	End Property
+
+	<Browsable(False)> _
+	Public Property BindingFormat() As String Implements IBusinessBindable.BindingFormat
+		Get
+			Return _BindingFormat
+		End Get
+		Set(ByVal Value As String)
+			_BindingFormat = Value
+		End Set
+	End Property
+
+#End Region
+
+	''' <summary>
+	''' Only a mode other than OnPropertyChanged is serialized.
+	''' </summary>
+	Private Function ShouldSerializeBindingUpdateMode() As Boolean Implements IBusinessBindable.ShouldSerializeBindingUpdateMode
+		If _BindingUpdateMode <> DataSourceUpdateMode.OnPropertyChanged Then
+			Return True
+		Else
+			Return False
+		End If
+	End Function
+
+	''' <summary>
+	''' Same default as the field initializer.
+	''' </summary>
+	Private Sub ResetBindingUpdateMode() Implements IBusinessBindable.ResetBindingUpdateMode
+		_BindingUpdateMode = DataSourceUpdateMode.OnPropertyChanged
+	End Sub
+
+	Private Sub ResetControlSourceUpdateMode()
+		_ControlSourceUpdateMode = ControlUpdateMode.OnPropertyChanged
+	End Sub
+
+	''' <summary>
+	''' The designer reaches these by name, so private access is enough.
+	''' </summary>
+	Private Function ShouldSerializeControlSourceUpdateMode() As Boolean
+		If _ControlSourceUpdateMode <> ControlUpdateMode.OnPropertyChanged Then
+			Return True
+		Else
+			Return False
+		End If
+	End Function
+
+	Private Function ShouldSerializeBusinessObject() As Boolean
+		' The field is read directly so this check never triggers the lazy defaulting.
+		If _BusinessObject Is Nothing Then
+			Return False
+		Else
+			Return True
+		End If
+	End Function
+
+	Private Sub ResetBusinessObject()
+		' Leaving the evaluated flag set means defaulting does not rerun.
+		_BusinessObject = Nothing
+	End Sub
+
+#Region  "Non Override Overriden Property Implementations"
+
+	Public Property BusinessObjectEvaluated() As Boolean Implements IBusinessBindable.BusinessObjectEvaluated
+		Get
+			Return _BusinessObjectEvaluated
+		End Get
+		Set(ByVal Value As Boolean)
+			' False lets the next BusinessObject read run the defaulting again.
+			_BusinessObjectEvaluated = Value
+		End Set
+	End Property
+
+#End Region
+
+End Class
