@@ -70,7 +70,7 @@ Public Class CalcEdit
 		End Set
 	End Property
 
-	Public Property BusinessObject() As Business.BusinessLayerBase Implements IBusinessBindable.BusinessObject
+	Public Property BusinessObject() As Business.BusinessLayerBase Implements IBusinessBindable.BusinessObject, IInitializeBusinessObject.BusinessObject
 		Get
 			' The default is worked out once, on the first read of BusinessObject. The flag is set
 			' before the call, so a failure or a nested read does not retry it. Set
@@ -166,7 +166,7 @@ Public Class CalcEdit
 	''' business object.
 	''' </summary>
 	Private _BusinessObjectEvaluated As Boolean = False
-	Public Property BusinessObjectEvaluated() As Boolean Implements Business.IInitializeBusinessObject.BusinessObjectEvaluated
+	Public Property BusinessObjectEvaluated() As Boolean Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return Me._BusinessObjectEvaluated
 		End Get

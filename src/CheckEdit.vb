@@ -69,7 +69,7 @@ Public Class CheckEdit
 		End Set
 	End Property
 
-	Public Property BusinessObject() As Business.BusinessLayerBase Implements IBusinessBindable.BusinessObject
+	Public Property BusinessObject() As Business.BusinessLayerBase Implements IBusinessBindable.BusinessObject, IInitializeBusinessObject.BusinessObject
 		Get
 			' The default is worked out once, on the first read. The flag is set first, so a
 			' failure is not retried until BusinessObjectEvaluated is set back to False.
@@ -157,7 +157,7 @@ Public Class CheckEdit
 #End Region
 
 	Private _BusinessObjectEvaluated As Boolean = False
-	Public Property BusinessObjectEvaluated() As Boolean Implements Business.IInitializeBusinessObject.BusinessObjectEvaluated
+	Public Property BusinessObjectEvaluated() As Boolean Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return Me._BusinessObjectEvaluated
 		End Get

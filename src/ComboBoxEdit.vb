@@ -153,7 +153,7 @@ Partial Public Class ComboBoxEdit
 		End Get
 	End Property
 
-	Public Property DataSource() As System.Data.DataTable
+	Public Property DataSource() As System.Data.DataTable Implements IListDataSource.DataSource
 		Get
 			Return _DataSource
 		End Get
@@ -173,7 +173,7 @@ Partial Public Class ComboBoxEdit
 		End Set
 	End Property
 
-	Public Property DisplayMember() As String
+	Public Property DisplayMember() As String Implements IListDataSource.DisplayMember
 		Get
 			Return _DisplayMember
 		End Get
@@ -185,7 +185,7 @@ Partial Public Class ComboBoxEdit
 		End Set
 	End Property
 
-	Public Property ValueMember() As String
+	Public Property ValueMember() As String Implements IListDataSource.ValueMember
 		Get
 			Return _ValueMember
 		End Get
@@ -312,7 +312,7 @@ Partial Public Class ComboBoxEdit
 
 	<Description("Determines how the data source will be updated from the interaction with the control."), _
 	Category("StrataFrame: Framework Settings")> _
-	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -345,7 +345,7 @@ Partial Public Class ComboBoxEdit
 	End Property
 
 	Public Property BusinessObject() As BusinessLayerBase _
-	 Implements IBusinessBindable.BusinessObject
+	 Implements IBusinessBindable.BusinessObject, IInitializeBusinessObject.BusinessObject
 		Get
 			' Evaluated at most once. The flag is set before the call, so a throwing call is
 			' not retried on later reads. Setting BusinessObjectEvaluated back to False forces
@@ -385,7 +385,7 @@ Partial Public Class ComboBoxEdit
 	Description("The property on this control to which the data is bound."), _
 	DefaultValue(False), _
 	Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(UITypeEditor))> _
-	Public Property IgnoreManageUIReadOnlyState() As Boolean
+	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState
 		End Get
@@ -422,7 +422,7 @@ Partial Public Class ComboBoxEdit
 	End Function
 
 	Public Property BusinessObjectEvaluated() As Boolean _
-	 Implements IBusinessBindable.BusinessObjectEvaluated
+	 Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get
@@ -523,7 +523,7 @@ Partial Public Class ComboBoxEdit
 		RaiseEvent ParentFormLoading()
 	End Sub
 
-	Protected Sub InitializeObject() Implements IInitializeBusinessObject.InitializeObject
+	Protected Sub InitializeObject() Implements IInitOnFormLoad.InitializeObject
 		' Populates only when PopulateOnLoad is explicitly set to PopulateOnLoad and the
 		' control has a non-blank name. UseInheritedDefault does not trigger a query here.
 		' _Loaded is set either way.
@@ -541,11 +541,11 @@ Partial Public Class ComboBoxEdit
 #Region " List Control Methods "
 
 	Public Overloads Sub Requery()
-		Me.PopulateCombo()
+		CType(Me, IListControl).PopulateList()
 	End Sub
 
 	Public Overloads Sub Requery(ByVal ParamArray Parameters() As Object)
-		Me.PopulateCombo(Parameters)
+		CType(Me, IListControl).PopulateList(Parameters)
 	End Sub
 
 	Private Sub IListControl_PopulateList(ByVal ParamArray Parameters() As Object) _

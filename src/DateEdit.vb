@@ -59,7 +59,7 @@ Public Class DateEdit
 
 	<Description("Determines how the data source will be updated from the interaction with the control."), _
 	Category("StrataFrame: Framework Settings")> _
-	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -92,7 +92,7 @@ Public Class DateEdit
 	End Property
 
 	Public Property BusinessObject() As BusinessLayerBase _
-	 Implements IBusinessBindable.BusinessObject
+	 Implements IBusinessBindable.BusinessObject, IInitializeBusinessObject.BusinessObject
 		Get
 			' Evaluated at most once. The flag is set before the call, so a throwing call is
 			' not retried on later reads. Setting BusinessObjectEvaluated back to False forces
@@ -132,7 +132,7 @@ Public Class DateEdit
 	Description("The property on this control to which the data is bound."), _
 	DefaultValue(False), _
 	Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(UITypeEditor))> _
-	Public Property IgnoreManageUIReadOnlyState() As Boolean
+	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState
 		End Get
@@ -181,7 +181,7 @@ Public Class DateEdit
 	End Sub
 
 	Public Property BusinessObjectEvaluated() As Boolean _
-	 Implements IBusinessBindable.BusinessObjectEvaluated
+	 Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get

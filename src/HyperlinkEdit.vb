@@ -62,7 +62,7 @@ End Property
 ''' <summary>Defaults the DataSourceUpdateMode property to OnPropertyChanged.</summary>
 <Category("StrataFrame: Framework Settings")> _
 <Description("Determines how the data source will be updated from the interaction with the control.")> _
-Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 Get
 Return _BindingUpdateMode
 End Get
@@ -166,7 +166,7 @@ End Property
     <Category("StrataFrame: Framework Settings")> _
        <Description("The property on this control to which the data is bound.")> _
        <Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
-       Public Property IgnoreManageUIReadOnlyState() As Boolean
+       Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState
         End Get
@@ -255,7 +255,7 @@ End Property
 
 #Region " BindingAlternateField Property Implementation "
 
-Public Property BusinessObjectEvaluated() As Boolean Implements VelmeNex.StrataFrame.UI.Windows.Forms.IBusinessBindable.BusinessObjectEvaluated
+Public Property BusinessObjectEvaluated() As Boolean Implements VelmeNex.StrataFrame.UI.Windows.Forms.IInitializeBusinessObject.BusinessObjectEvaluated
 Get
 Return _BusinessObjectEvaluated
 End Get

@@ -49,7 +49,7 @@ Public Class MRUEdit
 
 	<Category("StrataFrame: Framework Settings")> _
 	<Description("Determines how the data source will be updated from the interaction with the control.")> _
-	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -132,7 +132,7 @@ Public Class MRUEdit
 	<Category("StrataFrame: Framework Settings")> _
 	<DefaultValue(False)> _
 	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
-	Public Property IgnoreManageUIReadOnlyState() As Boolean
+	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState
 		End Get
@@ -202,7 +202,7 @@ Public Class MRUEdit
 
 #Region  "Non Override Overriden Property Implementations"
 
-	Public Property BusinessObjectEvaluated() As Boolean Implements IBusinessBindable.BusinessObjectEvaluated
+	Public Property BusinessObjectEvaluated() As Boolean Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get

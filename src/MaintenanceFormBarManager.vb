@@ -274,7 +274,7 @@ Public Class MaintenanceFormBarManager : Inherits BarManager : Implements VelmeN
 #Region "Parent Container"
 
     <System.ComponentModel.Category("StrataFrame: Framework Settings")> _
-    Public Property ParentContainer() As IContainerControl
+    Public Property ParentContainer() As IContainerControl Implements IInitOnFormLoad.ParentContainer
         Get
 
             'Try to set parent form automatically if not already set and object is being 
@@ -678,7 +678,7 @@ Public Class MaintenanceFormBarManager : Inherits BarManager : Implements VelmeN
     Private Event ParentFormLoading() Implements IInitOnFormLoad.ParentFormLoading
 
     Private Sub RaiseParentFormLoadingEvent() Implements IInitOnFormLoad.RaiseParentFormLoadingEvent
-
+        RaiseEvent ParentFormLoading()
     End Sub
 
 

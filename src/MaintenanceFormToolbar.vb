@@ -210,7 +210,7 @@ Public Class MaintenanceFormToolbar
             If Obj.IncludeInFormDelete Then
                 ' Set to false if anything other form isn't deleting as well.
                 If Me.ParentManager.AllowMultipleModifiedRecords _
-                    AndAlso Obj.EditingState <> BusinessEditingState.None _
+                    AndAlso Obj.EditingState <> BusinessEditingState.NoChanges _
                     Then
                     AllDeletedByForm = False
                 End If

@@ -58,7 +58,7 @@ Public Class MemoEdit
 
 	<Category("StrataFrame: Framework Settings")> _
 	<Description("Determines how the data source will be updated from the interaction with the control.")> _
-	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -139,7 +139,7 @@ Public Class MemoEdit
 	<Category("StrataFrame: Framework Settings")> _
 	<Description("The property on this control to which the data is bound.")> _
 	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
-	Public Property IgnoreManageUIReadOnlyState() As Boolean
+	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState
 		End Get
@@ -210,7 +210,7 @@ Public Class MemoEdit
 
 #Region  "Non Override Overriden Property Implementations"
 
-	Public Property BusinessObjectEvaluated() As Boolean Implements IBusinessBindable.BusinessObjectEvaluated
+	Public Property BusinessObjectEvaluated() As Boolean Implements IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get

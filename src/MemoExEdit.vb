@@ -52,7 +52,7 @@ Public Class MemoExEdit
 
 	<Description("Determines how the data source will be updated from the interaction with the control.")> _
 	<Category("StrataFrame: Framework Settings")> _
-	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -134,7 +134,7 @@ Public Class MemoExEdit
 	<Category("StrataFrame: Framework Settings")> _
 	<Description("The property on this control to which the data is bound.")> _
 	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
-	Public Property IgnoreManageUIReadOnlyState() As Boolean
+	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState
 		End Get
@@ -206,7 +206,7 @@ Public Class MemoExEdit
 #End Region
 #Region "Non Overriden Property Implementations"
 
-	Public Property BusinessObjectEvaluated() As Boolean Implements VelmeNex.StrataFrame.UI.Windows.Forms.IBusinessBindable.BusinessObjectEvaluated
+	Public Property BusinessObjectEvaluated() As Boolean Implements VelmeNex.StrataFrame.UI.Windows.Forms.IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get

@@ -56,7 +56,7 @@ Public Class PictureEdit
 
 	<Category("StrataFrame: Framework Settings")> _
 	<Description("Determines how the data source will be updated from the interaction with the control.")> _
-	Public Property DataSourceUpdateMode() As DataSourceUpdateMode
+	Public Property DataSourceUpdateMode() As DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
 		Get
 			Return _BindingUpdateMode
 		End Get
@@ -138,7 +138,7 @@ Public Class PictureEdit
 	<Description("The property on this control to which the data is bound.")> _
 	<Category("StrataFrame: Framework Settings")> _
 	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
-	Public Property IgnoreManageUIReadOnlyState() As Boolean
+	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState
 		End Get
@@ -212,7 +212,7 @@ Public Class PictureEdit
 
 #Region  "Non Override Overriden Property Implementations"
 
-	Public Property BusinessObjectEvaluated() As Boolean Implements VelmeNex.StrataFrame.UI.Windows.Forms.IBusinessBindable.BusinessObjectEvaluated
+	Public Property BusinessObjectEvaluated() As Boolean Implements VelmeNex.StrataFrame.UI.Windows.Forms.IInitializeBusinessObject.BusinessObjectEvaluated
 		Get
 			Return _BusinessObjectEvaluated
 		End Get

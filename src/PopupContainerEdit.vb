@@ -158,7 +158,7 @@ End Property
 <Category("StrataFrame: Framework Settings")> _
     <Description("The property on this control to which the data is bound.")> _
     <DefaultValue(False)> _
-Public Property IgnoreManageUIReadOnlyState() As Boolean
+Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState
         End Get

@@ -103,7 +103,7 @@ Public Class RadioGroup
     End Property
 
     Public Property BusinessObject() As VelmeNex.StrataFrame.Business.BusinessLayerBase _
-        Implements VelmeNex.StrataFrame.UI.Windows.Forms.IBusinessBindable.BusinessObject
+        Implements VelmeNex.StrataFrame.UI.Windows.Forms.IBusinessBindable.BusinessObject, VelmeNex.StrataFrame.UI.Windows.Forms.IInitializeBusinessObject.BusinessObject
 
         Get
 
@@ -182,7 +182,7 @@ Public Class RadioGroup
     <Category("StrataFrame: Framework Settings")> _
     <Description("The property on this control to which the data is bound.")> _
     <DefaultValue(False)> _
-Public Property IgnoreManageUIReadOnlyState() As Boolean
+Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState
         End Get

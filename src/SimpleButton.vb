@@ -155,7 +155,7 @@ Public Class SimpleButton
     <Description("The property on this control to which the data is bound.")> _
     <DefaultValue(False)> _
     <Category("StrataFrame: Framework Settings")> _
-Public Property IgnoreManageUIReadOnlyState() As Boolean
+Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState
         End Get

@@ -42,7 +42,7 @@ Public Class TimeEdit
 
     <System.ComponentModel.Description("Determines how the data source will be updated from the interaction with the control."), _
     System.ComponentModel.Category("StrataFrame: Framework Settings")> _
-    Public Property DataSourceUpdateMode() As System.Windows.Forms.DataSourceUpdateMode
+    Public Property DataSourceUpdateMode() As System.Windows.Forms.DataSourceUpdateMode Implements IBusinessBindable.BindingUpdateMode
         Get
             Return _BindingUpdateMode
         End Get
@@ -73,7 +73,7 @@ Public Class TimeEdit
     End Property
 
     Private _BusinessObjectEvaluated As Boolean = False
-    Public Property BusinessObject() As BusinessLayerBase Implements IInitializeBusinessObject.BusinessObject
+    Public Property BusinessObject() As BusinessLayerBase Implements IBusinessBindable.BusinessObject, IInitializeBusinessObject.BusinessObject
         Get
             ' The fallback runs at most once. Setting BusinessObjectEvaluated back to False makes
             ' the next read run it again.

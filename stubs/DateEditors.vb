@@ -1,0 +1,239 @@
+' Stand-in for DevExpress (not the real library): a small working replacement on top of Windows Forms.
+Imports System.ComponentModel
+Imports System.Globalization
+
+Namespace DevExpress.XtraEditors
+
+    ''' <summary>
+    ''' A text box holding a date in EditValue. While EditValue is empty or equals
+    ''' Properties.NullDate, the box shows Properties.NullText. Typed text becomes the new
+    ''' EditValue when the box is left or validated.
+    ''' </summary>
+    Public Class DateEdit
+        Inherits ButtonEdit
+
+        Private _editValue As Object
+
+        Public Event EditValueChanged As EventHandler
+
+        Public Sub New()
+            MyBase.New()
+            Me.Properties = New Repository.RepositoryItemDateEdit(Me)
+            ShowValue()
+        End Sub
+
+        <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
+        Public ReadOnly Property Properties() As Repository.RepositoryItemDateEdit
+
+        Public Property EditValue() As Object
+            Get
+                Return _editValue
+            End Get
+            Set(ByVal value As Object)
+                If Object.Equals(value, _editValue) Then Return
+                _editValue = value
+                ShowValue()
+                RaiseEvent EditValueChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        ''' <summary>Reads a date from a DateTime, or from a string in the invariant culture.</summary>
+        Friend Shared Function ToDate(ByVal value As Object, ByRef result As Date) As Boolean
+            If TypeOf value Is Date Then
+                result = CDate(value)
+                Return True
+            End If
+            Return TypeOf value Is String AndAlso _
+             Date.TryParse(CStr(value), CultureInfo.InvariantCulture, DateTimeStyles.None, result)
+        End Function
+
+        Private Function IsNullValue(ByVal value As Object) As Boolean
+            If value Is Nothing OrElse TypeOf value Is DBNull Then Return True
+            Dim nullDate As Date
+            Return TypeOf value Is Date AndAlso ToDate(Me.Properties.NullDate, nullDate) AndAlso CDate(value) = nullDate
+        End Function
+
+        Private Function FormatValue() As String
+            If IsNullValue(_editValue) Then Return Me.Properties.NullText
+            Dim value As Date
+            If ToDate(_editValue, value) Then Return value.ToShortDateString()
+            Return Convert.ToString(_editValue)
+        End Function
+
+        Friend Sub ShowValue()
+            Me.Text = FormatValue()
+        End Sub
+
+        Private Sub CommitText()
+            If Me.Text = FormatValue() Then Return
+            Dim value As Date
+            If Me.Text.Trim().Length = 0 OrElse Me.Text = Me.Properties.NullText Then
+                Me.EditValue = Nothing
+            ElseIf Date.TryParse(Me.Text, value) Then
+                Me.EditValue = value
+            End If
+            ShowValue()
+        End Sub
+
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            CommitText()
+            MyBase.OnLeave(e)
+        End Sub
+
+        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+            CommitText()
+            MyBase.OnValidating(e)
+        End Sub
+    End Class
+
+    ''' <summary>
+    ''' A text box holding a DateTime in EditValue, shown as a time of day. Typed text sets the
+    ''' time of the current date when the box is left or validated.
+    ''' </summary>
+    Public Class TimeEdit
+        Inherits ButtonEdit
+
+        Private _editValue As Object
+
+        Public Event EditValueChanged As EventHandler
+
+        Public Property EditValue() As Object
+            Get
+                Return _editValue
+            End Get
+            Set(ByVal value As Object)
+                If Object.Equals(value, _editValue) Then Return
+                _editValue = value
+                ShowValue()
+                RaiseEvent EditValueChanged(Me, EventArgs.Empty)
+            End Set
+        End Property
+
+        Private Function FormatValue() As String
+            Dim value As Date
+            If DateEdit.ToDate(_editValue, value) Then Return value.ToLongTimeString()
+            If _editValue Is Nothing OrElse TypeOf _editValue Is DBNull Then Return ""
+            Return Convert.ToString(_editValue)
+        End Function
+
+        Private Sub ShowValue()
+            Me.Text = FormatValue()
+        End Sub
+
+        Private Sub CommitText()
+            If Me.Text = FormatValue() Then Return
+            Dim typed As Date
+            Dim current As Date
+            If Me.Text.Trim().Length = 0 Then
+                Me.EditValue = Nothing
+            ElseIf Date.TryParse(Me.Text, typed) Then
+                If DateEdit.ToDate(_editValue, current) Then typed = current.Date.Add(typed.TimeOfDay)
+                Me.EditValue = typed
+            End If
+            ShowValue()
+        End Sub
+
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            CommitText()
+            MyBase.OnLeave(e)
+        End Sub
+
+        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+            CommitText()
+            MyBase.OnValidating(e)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Repository
+
+    ''' <summary>The settings of a DateEdit. Changing NullDate or NullText redraws the editor.</summary>
+    Public Class RepositoryItemDateEdit
+        Private ReadOnly _owner As DateEdit
+        Private _nullDate As Object
+        Private _nullText As String = ""
+
+        Friend Sub New(ByVal owner As DateEdit)
+            _owner = owner
+        End Sub
+
+        Public ReadOnly Property Buttons() As New Controls.EditorButtonCollection()
+
+        Public ReadOnly Property Mask() As New Mask.MaskProperties()
+
+        ''' <summary>A DateTime, or a string read with the invariant culture.</summary>
+        Public Property NullDate() As Object
+            Get
+                Return _nullDate
+            End Get
+            Set(ByVal value As Object)
+                _nullDate = value
+                _owner.ShowValue()
+            End Set
+        End Property
+
+        Public Property NullText() As String
+            Get
+                Return _nullText
+            End Get
+            Set(ByVal value As String)
+                _nullText = value
+                _owner.ShowValue()
+            End Set
+        End Property
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Controls
+
+    Public Enum ButtonPredefines
+        Glyph
+        Ellipsis
+        Combo
+        DropDown
+    End Enum
+
+    ''' <summary>A button shown beside an editor's text.</summary>
+    Public Class EditorButton
+        Public Sub New(ByVal kind As ButtonPredefines)
+            Me.Kind = kind
+        End Sub
+
+        Public Property Kind() As ButtonPredefines
+    End Class
+
+    Public Class EditorButtonCollection
+        Inherits System.Collections.ObjectModel.Collection(Of EditorButton)
+
+        Public Sub AddRange(ByVal buttons() As EditorButton)
+            For Each button As EditorButton In buttons
+                Me.Add(button)
+            Next
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Mask
+
+    Public Enum AutoCompleteType
+        [Default]
+        None
+        Strong
+    End Enum
+
+    Public Enum MaskType
+        None
+        DateTime
+        Numeric
+    End Enum
+
+    ''' <summary>What kind of input an editor expects.</summary>
+    Public Class MaskProperties
+        Public Property AutoComplete() As AutoCompleteType = AutoCompleteType.Default
+        Public Property MaskType() As MaskType = MaskType.None
+    End Class
+
+End Namespace
