@@ -1,3 +1,4 @@
+Imports System.ComponentModel.Design
 Imports DevEx = VelmeNex.StrataFrame.UI.Windows.Forms.DevEx
 
 ''' <summary>
@@ -76,6 +77,150 @@ Public Class BusinessBindingTests
                 Assert.True(Object.Equals(bo.CurrentDataTable.Rows(1)(field), CallByName(control, bindable.BindingProperty, CallType.Get)), name & " follows the record")
             End Using
         Next
+    End Sub
+
+    <Fact>
+    Public Sub J1_FormatAndUpdateModesAreHonoured()
+        Dim bo As BusinessLayer = SampleBusinessObject()
+        Using form As New BaseForm
+            Dim amount As New DevEx.TextEdit With {.BindingField = "Amount", .BindingFormat = "0.00"}
+            Dim name As New DevEx.TextEdit With {.BindingField = "Name"}
+            name.DataSourceUpdateMode = DataSourceUpdateMode.Never
+            form.Controls.AddRange(New Control() {amount, name})
+            amount.BusinessObject = bo
+            name.BusinessObject = bo
+            form.Show()
+            Assert.Equal("1.50", amount.Text)
+            bo.Edit()
+            name.Text = "Zed"
+            bo.Save()
+            Assert.Equal("Ann", bo.CurrentRow("Name"))
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J2_BoundControlsAreEditableOnlyWhileAddingOrEditing()
+        Dim bo As BusinessLayer = SampleBusinessObject()
+        Using form As New BaseForm
+            Dim managed As New DevEx.TextEdit With {.BindingField = "Name"}
+            Dim ignoring As New DevEx.CheckEdit With {.BindingField = "Active", .IgnoreManageUIReadOnlyState = True}
+            form.Controls.AddRange(New Control() {managed, ignoring})
+            managed.BusinessObject = bo
+            ignoring.BusinessObject = bo
+            form.Show()
+            Assert.False(managed.BindingEditable)
+            bo.Add()
+            Assert.True(managed.BindingEditable)
+            bo.Save()
+            Assert.False(managed.BindingEditable)
+            bo.Edit()
+            Assert.True(managed.BindingEditable)
+            bo.Undo()
+            Assert.False(managed.BindingEditable)
+            Assert.True(ignoring.BindingEditable)
+        End Using
+    End Sub
+
+    Public Class PrimaryForm
+        Inherits BaseForm
+        Public Sub New()
+            PrimaryBusinessObject = New BusinessLayer
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub J3_InTheDesignerControlsDefaultToTheFormsPrimaryObjectAndFindTheForm()
+        Using surface As New DesignSurface
+            surface.BeginLoad(GetType(PrimaryForm))
+            Dim host As IDesignerHost = DirectCast(surface.GetService(GetType(IDesignerHost)), IDesignerHost)
+            Dim form As BaseForm = DirectCast(host.RootComponent, BaseForm)
+            Dim text As DevEx.TextEdit = DirectCast(host.CreateComponent(GetType(DevEx.TextEdit)), DevEx.TextEdit)
+            Assert.Same(form.PrimaryBusinessObject, text.BusinessObject)
+            Dim check As DevEx.CheckEdit = DirectCast(host.CreateComponent(GetType(DevEx.CheckEdit)), DevEx.CheckEdit)
+            Assert.Same(form, check.ParentContainer)
+            Dim bar As DevEx.MaintenanceFormBarManager = DirectCast(host.CreateComponent(GetType(DevEx.MaintenanceFormBarManager)), DevEx.MaintenanceFormBarManager)
+            Assert.Same(form, bar.ParentContainer)
+
+            ' With no primary object the default stays empty until BusinessObjectEvaluated is reset.
+            Dim calc As DevEx.CalcEdit = DirectCast(host.CreateComponent(GetType(DevEx.CalcEdit)), DevEx.CalcEdit)
+            Dim primary As BusinessLayer = form.PrimaryBusinessObject
+            form.PrimaryBusinessObject = Nothing
+            Assert.Null(calc.BusinessObject)
+            form.PrimaryBusinessObject = primary
+            Assert.Null(calc.BusinessObject)
+            calc.BusinessObjectEvaluated = False
+            Assert.Same(primary, calc.BusinessObject)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub J3_ARootThatIsNoContainerIsReported()
+        Using surface As New DesignSurface
+            surface.BeginLoad(GetType(UserControl))
+            Dim host As IDesignerHost = DirectCast(surface.GetService(GetType(IDesignerHost)), IDesignerHost)
+            Dim check As DevEx.CheckEdit = DirectCast(host.CreateComponent(GetType(DevEx.CheckEdit)), DevEx.CheckEdit)
+            Dim message As String = Nothing
+            Using closer As New Timer With {.Interval = 200}
+                AddHandler closer.Tick, Sub()
+                                            For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                If f.Text = "Invalid StrataFrame Container" Then
+                                                    message = f.Text
+                                                    f.Close()
+                                                End If
+                                            Next
+                                        End Sub
+                closer.Start()
+                Assert.Null(check.ParentContainer)
+            End Using
+            Assert.NotNull(message)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EditingStateAndDirtyTracking()
+        Dim bo As BusinessLayer = SampleBusinessObject()
+        Dim states As New List(Of BusinessEditingState)
+        AddHandler bo.EditingStateChanged, Sub(e) states.Add(e.EditingState)
+        Assert.False(bo.IsDirty)
+        bo.Add()
+        Assert.Equal(4, bo.Count)
+        Assert.Equal(3, bo.CurrentRowIndex)
+        Assert.True(bo.IsDirty)
+        bo.Undo()
+        Assert.Equal(3, bo.Count)
+        Assert.False(bo.IsDirty)
+        bo.Edit()
+        Assert.True(bo.IsDirty)
+        bo.CurrentRow("Name") = "Zed"
+        bo.Save()
+        Assert.False(bo.IsDirty)
+        Assert.Equal(DataRowState.Unchanged, bo.CurrentRow.RowState)
+        bo.DeleteCurrentRow(True)
+        Assert.Equal(2, bo.Count)
+        Assert.True(bo.IsDirty)
+        bo.Undo()
+        Assert.Equal(3, bo.Count)
+        bo.DeleteCurrentRow(False)
+        Assert.Equal(2, bo.Count)
+        Assert.False(bo.IsDirty)
+        Assert.Equal({BusinessEditingState.Adding, BusinessEditingState.NoChanges, BusinessEditingState.Editing, BusinessEditingState.NoChanges,
+                      BusinessEditingState.NoChanges, BusinessEditingState.NoChanges, BusinessEditingState.NoChanges}, states.ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub NavigationStopsAtTheEndsAndReportsThePosition()
+        Dim bo As BusinessLayer = SampleBusinessObject()
+        Dim positions As New List(Of BusinessNavigatedPosition)
+        AddHandler bo.Navigated, Sub(e) positions.Add(e.NavigatedPosition)
+        bo.MovePrevious()
+        Assert.Equal(0, bo.CurrentRowIndex)
+        bo.MoveNext()
+        bo.MoveLast()
+        bo.MoveNext()
+        Assert.Equal(2, bo.CurrentRowIndex)
+        bo.MoveFirst()
+        bo.MoveToRow(bo.CurrentDataTable.Rows(1))
+        Assert.Equal({BusinessNavigatedPosition.Middle, BusinessNavigatedPosition.Last, BusinessNavigatedPosition.First, BusinessNavigatedPosition.Middle}, positions.ToArray())
     End Sub
 
 End Class

@@ -105,7 +105,21 @@ Namespace Global.VelmeNex.StrataFrame.Business
             Dim b As New Binding(Control.BindingProperty, _Source, Control.BindingField, True, Control.BindingUpdateMode)
             b.FormatString = Control.BindingFormat
             b.ControlUpdateMode = Control.ControlSourceUpdateMode
+            AddHandler b.Format, AddressOf Binding_Format
             target.DataBindings.Add(b)
+        End Sub
+
+        ''' <summary>
+        ''' Applies the binding's format to a value shown as text, and shows an empty field as the
+        ''' default of the control's property.
+        ''' </summary>
+        Private Sub Binding_Format(ByVal sender As Object, ByVal e As ConvertEventArgs)
+            Dim b As Binding = DirectCast(sender, Binding)
+            If e.Value Is DBNull.Value AndAlso e.DesiredType IsNot GetType(Object) Then
+                e.Value = If(e.DesiredType.IsValueType, Activator.CreateInstance(e.DesiredType), Nothing)
+            ElseIf b.FormatString.Length > 0 AndAlso e.DesiredType Is GetType(String) AndAlso TypeOf e.Value Is IFormattable Then
+                e.Value = DirectCast(e.Value, IFormattable).ToString(b.FormatString, Nothing)
+            End If
         End Sub
 
         ''' <summary>
