@@ -74,14 +74,7 @@ Namespace DevExpress.XtraEditors
 
     ''' <summary>A number box for any Decimal. Binds through Value and ValueChanged.</summary>
     Public Class CalcEdit
-        Inherits NumericUpDown
-
-        Public Sub New()
-            MyBase.New()
-            Me.Minimum = Decimal.MinValue
-            Me.Maximum = Decimal.MaxValue
-            Me.DecimalPlaces = 2
-        End Sub
+        Inherits SpinEdit
     End Class
 
     ''' <summary>

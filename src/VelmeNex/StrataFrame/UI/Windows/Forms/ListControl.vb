@@ -30,7 +30,7 @@ Namespace Global.VelmeNex.StrataFrame.UI.Windows.Forms
                 End If
             End If
             If Not Control.TopMostItem.IsEmpty Then
-                items.Insert(0, New ComboBoxItem(Control.TopMostItem.Display, Control.TopMostItem.Value))
+                items.Insert(0, Control.TopMostItem)
             End If
 
             Dim table As New DataTable

@@ -89,39 +89,18 @@ Namespace Global.VelmeNex.StrataFrame.UI.Windows.Forms
     ''' An item placed before all the others of a list, such as "(None)". An empty one adds nothing.
     ''' </summary>
     Public Class TopMostListItem
-
-        Private _Display As String
-        Private _Value As Object
+        Inherits ComboBoxItem
 
         Public Sub New(ByVal Display As String, ByVal Value As Object)
-            _Display = Display
-            _Value = Value
+            MyBase.New(Display, Value)
         End Sub
-
-        Public Property Display() As String
-            Get
-                Return _Display
-            End Get
-            Set(ByVal Value As String)
-                _Display = Value
-            End Set
-        End Property
-
-        Public Property Value() As Object
-            Get
-                Return _Value
-            End Get
-            Set(ByVal Value As Object)
-                _Value = Value
-            End Set
-        End Property
 
         ''' <summary>
         ''' True when the display text is empty and the value is Nothing or an empty string.
         ''' </summary>
         Public ReadOnly Property IsEmpty() As Boolean
             Get
-                Return String.IsNullOrEmpty(_Display) AndAlso (_Value Is Nothing OrElse "".Equals(_Value))
+                Return String.IsNullOrEmpty(Display) AndAlso (Value Is Nothing OrElse "".Equals(Value))
             End Get
         End Property
 
