@@ -63,9 +63,18 @@ Namespace Global.VelmeNex.StrataFrame.Business
         ''' </summary>
         Public ReadOnly Property IsDirty() As Boolean
             Get
-                Return _EditingState <> BusinessEditingState.NoChanges OrElse CurrentDataTable.GetChanges() IsNot Nothing
+                Return _EditingState <> BusinessEditingState.NoChanges OrElse CurrentDataTable.Rows.Cast(Of DataRow)().Any(AddressOf IsChanged)
             End Get
         End Property
+
+        ''' <summary>
+        ''' A modified record counts only where a value differs from the original one, since showing
+        ''' a record through a binding may write its own values back.
+        ''' </summary>
+        Private Function IsChanged(ByVal Row As DataRow) As Boolean
+            If Row.RowState <> DataRowState.Modified Then Return Row.RowState <> DataRowState.Unchanged
+            Return CurrentDataTable.Columns.Cast(Of DataColumn)().Any(Function(c) Not Object.Equals(Row(c, DataRowVersion.Original), Row(c, DataRowVersion.Current)))
+        End Function
 
         ''' <summary>
         ''' Whether a form's delete includes this object.
