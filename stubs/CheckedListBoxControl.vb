@@ -18,7 +18,6 @@ Namespace DevExpress.XtraEditors
 
         Public Sub New()
             MyBase.New()
-            Me.CheckOnClick = True
             Me.Items = New XtraEditors.Controls.CheckedListBoxItemCollection(Me)
         End Sub
 

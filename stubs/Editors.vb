@@ -139,13 +139,17 @@ Namespace DevExpress.XtraEditors
             Me.Size = New Size(100, 100)
         End Sub
 
-        Public Property Image() As Image
+        ''' <summary>
+        ''' Typed Object, so that a binding can hand an empty field (DBNull) to it under Mono; anything
+        ''' but an Image shows no image.
+        ''' </summary>
+        Public Property Image() As Object
             Get
                 Return _image
             End Get
-            Set(ByVal value As Image)
+            Set(ByVal value As Object)
                 If value Is _image Then Return
-                _image = value
+                _image = TryCast(value, Image)
                 Me.Invalidate()
                 RaiseEvent ImageChanged(Me, EventArgs.Empty)
             End Set
@@ -161,13 +165,23 @@ Namespace DevExpress.XtraEditors
         End Sub
     End Class
 
-    ''' <summary>Holds one chosen value. Binds through EditValue and EditValueChanged.</summary>
+    ''' <summary>
+    ''' A group of radio buttons, one per item of Properties.Items. Holds the chosen item's value in
+    ''' EditValue; binds through EditValue and EditValueChanged.
+    ''' </summary>
     Public Class RadioGroup
-        Inherits Control
+        Inherits Panel
 
         Private _editValue As Object
 
         Public Event EditValueChanged As EventHandler
+
+        Public Sub New()
+            MyBase.New()
+            Me.Properties = New Repository.RepositoryItemRadioGroup(Me)
+        End Sub
+
+        Public ReadOnly Property Properties() As Repository.RepositoryItemRadioGroup
 
         Public Property EditValue() As Object
             Get
@@ -176,9 +190,65 @@ Namespace DevExpress.XtraEditors
             Set(ByVal value As Object)
                 If Object.Equals(value, _editValue) Then Return
                 _editValue = value
+                For Each button As RadioButton In Me.Controls
+                    button.Checked = Object.Equals(button.Tag, value)
+                Next
                 RaiseEvent EditValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
+
+        Friend Sub AddButton(ByVal item As Controls.RadioGroupItem)
+            Dim button As New RadioButton With {.Text = item.Description, .Tag = item.Value, .AutoSize = True}
+            button.Location = New Point(4 + Me.Controls.Count * 90, 2)
+            button.Checked = Object.Equals(item.Value, _editValue)
+            AddHandler button.CheckedChanged, Sub() If button.Checked Then Me.EditValue = button.Tag
+            Me.Controls.Add(button)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Controls
+
+    ''' <summary>One choice of a RadioGroup: the value it stands for and its caption.</summary>
+    Public Class RadioGroupItem
+        Public Sub New(ByVal value As Object, ByVal description As String)
+            Me.Value = value
+            Me.Description = description
+        End Sub
+
+        Public Property Value() As Object
+        Public Property Description() As String
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Repository
+
+    ''' <summary>The settings of a RadioGroup: adding an item adds its radio button.</summary>
+    Public Class RepositoryItemRadioGroup
+        Private ReadOnly _owner As RadioGroup
+
+        Friend Sub New(ByVal owner As RadioGroup)
+            _owner = owner
+        End Sub
+
+        Public ReadOnly Property Items() As New RadioGroupItemCollection(Me)
+
+        Public Class RadioGroupItemCollection
+            Inherits System.Collections.ObjectModel.Collection(Of Controls.RadioGroupItem)
+
+            Private ReadOnly _settings As RepositoryItemRadioGroup
+
+            Friend Sub New(ByVal settings As RepositoryItemRadioGroup)
+                _settings = settings
+            End Sub
+
+            Protected Overrides Sub InsertItem(ByVal index As Integer, ByVal item As Controls.RadioGroupItem)
+                MyBase.InsertItem(index, item)
+                _settings._owner.AddButton(item)
+            End Sub
+        End Class
     End Class
 
 End Namespace

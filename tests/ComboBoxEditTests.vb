@@ -74,11 +74,24 @@ Public Class ComboBoxEditTests
 
     <Fact>
     Public Sub J6_PopulateOnLoadFillsANamedComboWhenTheFormIsShown()
-        Dim onLoad As New DevEx.ComboBoxEdit With {.Name = "OnLoad", .PopulateOnLoad = PopulateOnLoadOptions.PopulateOnLoad}
+        Dim t As New DataTable
+        t.Columns.Add("Shade", GetType(Integer)) : t.Rows.Add(3)
+        Dim bo As New BusinessLayer With {.CurrentDataTable = t}
+        Dim onLoad As New DevEx.ComboBoxEdit With {.Name = "OnLoad", .PopulateOnLoad = PopulateOnLoadOptions.PopulateOnLoad, .BindingField = "Shade"}
         Dim unnamed As New DevEx.ComboBoxEdit With {.PopulateOnLoad = PopulateOnLoadOptions.PopulateOnLoad}
         Dim inherited As New DevEx.ComboBoxEdit With {.Name = "Inherited"}
-        Using Shown(onLoad, unnamed, inherited)
+        Using f As New BaseForm With {.PrimaryBusinessObject = bo}
+            For Each c As DevEx.ComboBoxEdit In {onLoad, unnamed, inherited}
+                f.Controls.Add(c)
+                c.ParentContainer = f
+                c.PopulationType = ListPopulationType.Enumeration
+                c.PopulationEnumName = GetType(ComboShade).FullName
+            Next
+            onLoad.BusinessObject = bo
+            f.Show()
             Assert.Equal({3, 0, 0}, {onLoad, unnamed, inherited}.Select(Function(c) c.Properties.Items.Count))
+            ' The record's value shows once the list is filled.
+            Assert.Equal(3, onLoad.SelectedValue)
         End Using
     End Sub
 

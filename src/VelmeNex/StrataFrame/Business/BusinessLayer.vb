@@ -102,6 +102,13 @@ Namespace Global.VelmeNex.StrataFrame.Business
             ManageReadOnlyState(Control)
         End Sub
 
+        ''' <summary>
+        ''' Shows the current record again in the bound controls.
+        ''' </summary>
+        Friend Sub RefreshBoundControls()
+            _Source.ResetCurrentItem()
+        End Sub
+
         Private Sub BoundControl_BindingContextChanged(ByVal sender As Object, ByVal e As EventArgs)
             BindControl(DirectCast(sender, IBusinessBindable))
         End Sub

@@ -172,7 +172,8 @@ Namespace Global.VelmeNex.StrataFrame.UI.Windows.Forms
 
         ''' <summary>
         ''' After the Load event, tells and initializes each registered object, lowest
-        ''' InitializationPriority first. A missing localization keeps the object's own text.
+        ''' InitializationPriority first, then shows each business object's current record again in
+        ''' the controls that initialization filled. A missing localization keeps the object's text.
         ''' </summary>
         Protected Overrides Sub OnLoad(ByVal e As EventArgs)
             MyBase.OnLoad(e)
@@ -182,6 +183,9 @@ Namespace Global.VelmeNex.StrataFrame.UI.Windows.Forms
                     obj.InitializeObject()
                 Catch ex As KeyNotFoundException
                 End Try
+            Next
+            For Each bo As BusinessLayer In _BusinessObjects
+                bo.RefreshBoundControls()
             Next
         End Sub
 

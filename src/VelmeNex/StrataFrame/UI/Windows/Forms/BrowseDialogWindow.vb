@@ -72,6 +72,7 @@ Namespace Global.VelmeNex.StrataFrame.UI.Windows.Forms
             cmdCancel.DialogResult = DialogResult.Cancel
             pnlButtons.Dock = DockStyle.Bottom
             pnlButtons.Height = 36
+            pnlButtons.Width = Me.ClientSize.Width
             pnlButtons.Controls.AddRange(New Control() {cmdSearch, cmdOK, cmdCancel})
 
             ' The list is added first so it fills what the docked panels leave.
