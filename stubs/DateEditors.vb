@@ -5,25 +5,15 @@ Imports System.Globalization
 Namespace DevExpress.XtraEditors
 
     ''' <summary>
-    ''' A text box holding a date in EditValue. While EditValue is empty or equals
-    ''' Properties.NullDate, the box shows Properties.NullText. Typed text becomes the new
-    ''' EditValue when the box is left or validated.
+    ''' A text box holding a value in EditValue and showing it as text. Typed text is committed
+    ''' when the box is left or validated. Binds through EditValue and EditValueChanged.
     ''' </summary>
-    Public Class DateEdit
+    Public MustInherit Class BaseDateTimeEdit
         Inherits ButtonEdit
 
         Private _editValue As Object
 
         Public Event EditValueChanged As EventHandler
-
-        Public Sub New()
-            MyBase.New()
-            Me.Properties = New Repository.RepositoryItemDateEdit(Me)
-            ShowValue()
-        End Sub
-
-        <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
-        Public ReadOnly Property Properties() As Repository.RepositoryItemDateEdit
 
         Public Property EditValue() As Object
             Get
@@ -36,6 +26,31 @@ Namespace DevExpress.XtraEditors
                 RaiseEvent EditValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
+
+        Protected MustOverride Function FormatValue() As String
+
+        ''' <summary>Sets EditValue from the typed text where it reads as a value.</summary>
+        Protected MustOverride Sub ParseText()
+
+        Friend Sub ShowValue()
+            Me.Text = FormatValue()
+        End Sub
+
+        Private Sub CommitText()
+            If Me.Text = FormatValue() Then Return
+            If Me.Text.Trim().Length = 0 Then Me.EditValue = Nothing Else ParseText()
+            ShowValue()
+        End Sub
+
+        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
+            CommitText()
+            MyBase.OnLeave(e)
+        End Sub
+
+        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
+            CommitText()
+            MyBase.OnValidating(e)
+        End Sub
 
         ''' <summary>Reads a date from a DateTime, or from a string in the invariant culture.</summary>
         Friend Shared Function ToDate(ByVal value As Object, ByRef result As Date) As Boolean
@@ -46,6 +61,23 @@ Namespace DevExpress.XtraEditors
             Return TypeOf value Is String AndAlso _
              Date.TryParse(CStr(value), CultureInfo.InvariantCulture, DateTimeStyles.None, result)
         End Function
+    End Class
+
+    ''' <summary>
+    ''' A box holding a date in EditValue. While EditValue is empty or equals Properties.NullDate,
+    ''' the box shows Properties.NullText.
+    ''' </summary>
+    Public Class DateEdit
+        Inherits BaseDateTimeEdit
+
+        Public Sub New()
+            MyBase.New()
+            Me.Properties = New Repository.RepositoryItemDateEdit(Me)
+            ShowValue()
+        End Sub
+
+        <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> _
+        Public ReadOnly Property Properties() As Repository.RepositoryItemDateEdit
 
         Private Function IsNullValue(ByVal value As Object) As Boolean
             If value Is Nothing OrElse TypeOf value Is DBNull Then Return True
@@ -53,94 +85,44 @@ Namespace DevExpress.XtraEditors
             Return TypeOf value Is Date AndAlso ToDate(Me.Properties.NullDate, nullDate) AndAlso CDate(value) = nullDate
         End Function
 
-        Private Function FormatValue() As String
-            If IsNullValue(_editValue) Then Return Me.Properties.NullText
+        Protected Overrides Function FormatValue() As String
+            If IsNullValue(Me.EditValue) Then Return Me.Properties.NullText
             Dim value As Date
-            If ToDate(_editValue, value) Then Return value.ToShortDateString()
-            Return Convert.ToString(_editValue)
+            If ToDate(Me.EditValue, value) Then Return value.ToShortDateString()
+            Return Convert.ToString(Me.EditValue)
         End Function
 
-        Friend Sub ShowValue()
-            Me.Text = FormatValue()
-        End Sub
-
-        Private Sub CommitText()
-            If Me.Text = FormatValue() Then Return
+        Protected Overrides Sub ParseText()
             Dim value As Date
-            If Me.Text.Trim().Length = 0 OrElse Me.Text = Me.Properties.NullText Then
+            If Me.Text = Me.Properties.NullText Then
                 Me.EditValue = Nothing
             ElseIf Date.TryParse(Me.Text, value) Then
                 Me.EditValue = value
             End If
-            ShowValue()
-        End Sub
-
-        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
-            CommitText()
-            MyBase.OnLeave(e)
-        End Sub
-
-        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
-            CommitText()
-            MyBase.OnValidating(e)
         End Sub
     End Class
 
     ''' <summary>
-    ''' A text box holding a DateTime in EditValue, shown as a time of day. Typed text sets the
-    ''' time of the current date when the box is left or validated.
+    ''' A box holding a DateTime in EditValue, shown as a time of day. Typed text sets the time of
+    ''' the current date.
     ''' </summary>
     Public Class TimeEdit
-        Inherits ButtonEdit
+        Inherits BaseDateTimeEdit
 
-        Private _editValue As Object
-
-        Public Event EditValueChanged As EventHandler
-
-        Public Property EditValue() As Object
-            Get
-                Return _editValue
-            End Get
-            Set(ByVal value As Object)
-                If Object.Equals(value, _editValue) Then Return
-                _editValue = value
-                ShowValue()
-                RaiseEvent EditValueChanged(Me, EventArgs.Empty)
-            End Set
-        End Property
-
-        Private Function FormatValue() As String
+        Protected Overrides Function FormatValue() As String
             Dim value As Date
-            If DateEdit.ToDate(_editValue, value) Then Return value.ToLongTimeString()
-            If _editValue Is Nothing OrElse TypeOf _editValue Is DBNull Then Return ""
-            Return Convert.ToString(_editValue)
+            If ToDate(Me.EditValue, value) Then Return value.ToLongTimeString()
+            If Me.EditValue Is Nothing OrElse TypeOf Me.EditValue Is DBNull Then Return ""
+            Return Convert.ToString(Me.EditValue)
         End Function
 
-        Private Sub ShowValue()
-            Me.Text = FormatValue()
-        End Sub
-
-        Private Sub CommitText()
-            If Me.Text = FormatValue() Then Return
+        Protected Overrides Sub ParseText()
             Dim typed As Date
             Dim current As Date
-            If Me.Text.Trim().Length = 0 Then
-                Me.EditValue = Nothing
-            ElseIf Date.TryParse(Me.Text, typed) Then
-                If DateEdit.ToDate(_editValue, current) Then typed = current.Date.Add(typed.TimeOfDay)
+            If Date.TryParse(Me.Text, typed) Then
+                If ToDate(Me.EditValue, current) Then typed = current.Date.Add(typed.TimeOfDay)
                 Me.EditValue = typed
             End If
-            ShowValue()
-        End Sub
-
-        Protected Overrides Sub OnLeave(ByVal e As EventArgs)
-            CommitText()
-            MyBase.OnLeave(e)
-        End Sub
-
-        Protected Overrides Sub OnValidating(ByVal e As CancelEventArgs)
-            CommitText()
-            MyBase.OnValidating(e)
         End Sub
     End Class
 
