@@ -41,13 +41,7 @@ Namespace DevExpress.XtraEditors
 
     ''' <summary>A multi-line text box for long text.</summary>
     Public Class MemoExEdit
-        Inherits TextEdit
-
-        Public Sub New()
-            MyBase.New()
-            Me.Multiline = True
-            Me.AcceptsReturn = True
-        End Sub
+        Inherits MemoEdit
     End Class
 
     ''' <summary>A check box. Binds through Checked and CheckedChanged.</summary>
