@@ -58,7 +58,7 @@ Public Class BaseFormTests
     End Sub
 
     <Fact>
-    Public Sub TheFormsListsPickItsBusinessObjects()
+    Public Sub TheFormsListsPickItsBusinessObjectsAndItActsOnThemAndRelaysTheirChanges()
         Dim primary As BusinessLayer = BusinessBindingTests.SampleBusinessObject()
         Dim child As BusinessLayer = BusinessBindingTests.SampleBusinessObject()
         Dim lookup As BusinessLayer = BusinessBindingTests.SampleBusinessObject()
@@ -73,19 +73,7 @@ Public Class BaseFormTests
             Assert.Equal({primary, child}, form.GetListOfDeleteBOs().ToArray())
             Assert.Equal({primary, child, lookup}, form.GetListOfSaveBOs().ToArray())
             Assert.Equal({primary, child, lookup}, form.GetListOfUndoBOs().ToArray())
-        End Using
-    End Sub
 
-    <Fact>
-    Public Sub TheFormActsOnItsBusinessObjectsAndRelaysTheirChanges()
-        Dim primary As BusinessLayer = BusinessBindingTests.SampleBusinessObject()
-        Dim child As BusinessLayer = BusinessBindingTests.SampleBusinessObject()
-        Dim lookup As BusinessLayer = BusinessBindingTests.SampleBusinessObject()
-        lookup.IncludeInFormDelete = False
-        Using form As New BaseForm
-            form.PrimaryBusinessObject = primary
-            form.BusinessObjects.Add(child)
-            form.BusinessObjects.Add(lookup)
             Dim relayed As New List(Of String)
             AddHandler form.FormEditingStateChanged, Sub(e) relayed.Add(e.EditingState.ToString())
             AddHandler form.FormNavigated, Sub(e) relayed.Add(e.NavigatedPosition.ToString())
