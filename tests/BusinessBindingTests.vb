@@ -103,16 +103,18 @@ Public Class BusinessBindingTests
         Dim bo As BusinessLayer = SampleBusinessObject()
         Using form As New BaseForm
             Dim managed As New DevEx.TextEdit With {.BindingField = "Name"}
-            Dim ignoring As New DevEx.CheckEdit With {.BindingField = "Active", .IgnoreManageUIReadOnlyState = True}
+            ' Set up in designer order: BusinessObject before IgnoreManageUIReadOnlyState, then onto the form.
+            Dim ignoring As New DevEx.TextEdit With {.BindingField = "Amount", .BusinessObject = bo, .IgnoreManageUIReadOnlyState = True}
             form.Controls.AddRange(New Control() {managed, ignoring})
             managed.BusinessObject = bo
-            ignoring.BusinessObject = bo
             form.Show()
             Assert.False(managed.BindingEditable)
+            Assert.True(ignoring.BindingEditable)
             bo.Add()
             Assert.True(managed.BindingEditable)
             bo.Save()
             Assert.False(managed.BindingEditable)
+            Assert.True(ignoring.BindingEditable)
             bo.Edit()
             Assert.True(managed.BindingEditable)
             bo.Undo()

@@ -96,10 +96,9 @@ Namespace Global.VelmeNex.StrataFrame.Business
                 _BoundControls.Add(Control)
                 AddHandler target.BindingContextChanged, AddressOf BoundControl_BindingContextChanged
             End If
-            ' The binding is made once the control has a binding context, with the settings it
-            ' holds then, and made again whenever that context changes.
+            ' The binding is made, and the managed read-only state applied, once the control has a
+            ' binding context, with the settings it holds then, and again whenever that context changes.
             If target.BindingContext IsNot Nothing Then BindControl(Control)
-            ManageReadOnlyState(Control)
         End Sub
 
         ''' <summary>
@@ -115,6 +114,7 @@ Namespace Global.VelmeNex.StrataFrame.Business
 
         Private Sub BindControl(ByVal Control As IBusinessBindable)
             Dim target As Control = DirectCast(Control, Control)
+            ManageReadOnlyState(Control)
             Dim old As Binding = target.DataBindings(Control.BindingProperty)
             If old IsNot Nothing Then target.DataBindings.Remove(old)
             If Control.BindingField.Length = 0 Then Return
@@ -122,6 +122,7 @@ Namespace Global.VelmeNex.StrataFrame.Business
             b.FormatString = Control.BindingFormat
             b.ControlUpdateMode = Control.ControlSourceUpdateMode
             AddHandler b.Format, AddressOf Binding_Format
+            AddHandler b.Parse, AddressOf Binding_Parse
             target.DataBindings.Add(b)
         End Sub
 
@@ -136,6 +137,13 @@ Namespace Global.VelmeNex.StrataFrame.Business
             ElseIf b.FormatString.Length > 0 AndAlso e.DesiredType Is GetType(String) AndAlso TypeOf e.Value Is IFormattable Then
                 e.Value = DirectCast(e.Value, IFormattable).ToString(b.FormatString, Nothing)
             End If
+        End Sub
+
+        ''' <summary>
+        ''' Writes an empty text back as an empty field where the field holds a value type.
+        ''' </summary>
+        Private Sub Binding_Parse(ByVal sender As Object, ByVal e As ConvertEventArgs)
+            If e.DesiredType.IsValueType AndAlso Object.Equals(e.Value, "") Then e.Value = DBNull.Value
         End Sub
 
         ''' <summary>
