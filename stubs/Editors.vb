@@ -72,8 +72,8 @@ Namespace DevExpress.XtraEditors
     End Class
 
     ''' <summary>
-    ''' Shows a colour swatch and its name; a click opens a colour dialog. Binds through Color and
-    ''' ColorChanged.
+    ''' Shows a colour swatch and its name (none for an empty colour); a click opens a colour dialog.
+    ''' Binds through Color and ColorChanged.
     ''' </summary>
     Public Class ColorEdit
         Inherits Control
@@ -107,7 +107,7 @@ Namespace DevExpress.XtraEditors
                 e.Graphics.FillRectangle(brush, swatch)
             End Using
             e.Graphics.DrawRectangle(Pens.Black, swatch)
-            TextRenderer.DrawText(e.Graphics, _color.Name, Me.Font, New Point(side + 6, 2), Me.ForeColor)
+            TextRenderer.DrawText(e.Graphics, If(_color.IsEmpty, "", _color.Name), Me.Font, New Point(side + 6, 2), Me.ForeColor)
         End Sub
 
         Protected Overrides Sub OnClick(ByVal e As EventArgs)
@@ -193,7 +193,14 @@ Namespace DevExpress.XtraEditors
 
         Friend Sub AddButton(ByVal item As Controls.RadioGroupItem)
             Dim button As New RadioButton With {.Text = item.Description, .Tag = item.Value, .AutoSize = True}
-            button.Location = New Point(4 + Me.Controls.Count * 90, 2)
+            ' Sized to its caption (Mono's AutoSize keeps at least the default width) and placed after
+            ' the previous choice, so that none covers another's circle.
+            Dim fit As Size = button.PreferredSize
+            button.AutoSize = False
+            button.Size = fit
+            Dim left As Integer = 4
+            If Me.Controls.Count > 0 Then left = Me.Controls(Me.Controls.Count - 1).Right + 2
+            button.Location = New Point(left, 2)
             button.Checked = Object.Equals(item.Value, _editValue)
             AddHandler button.CheckedChanged, Sub() If button.Checked Then Me.EditValue = button.Tag
             Me.Controls.Add(button)
