@@ -11,7 +11,7 @@ Public Class CalcEdit
 	Implements IBusinessBindable, IInitializeBusinessObject
 
 #Region " Member Variables "
-	Private _BusinessObject As BusinessLayer
+	Private _BusinessObject As BusinessLayerBase
 	Private _BindingField As String = ""
 	Private _BindingFormat As String = ""
 	Private _BindingProperty As String = "Value"
@@ -87,8 +87,7 @@ Public Class CalcEdit
 			Return Me._BusinessObject
 		End Get
 		Set(ByVal Value As Business.BusinessLayerBase)
-			' Only a non-Nothing value assigned outside the designer is registered. The conversion
-			' to BusinessLayer throws InvalidCastException for other BusinessLayerBase types.
+			' Only a non-Nothing value assigned outside the designer is registered.
 			If Not Me.DesignMode AndAlso Not Value Is Nothing Then Value.AddToListOfBoundControls(Me)
 			Me._BusinessObject = Value
 		End Set
@@ -103,9 +102,8 @@ Public Class CalcEdit
 		End Set
 	End Property
 
-	<Description("The property on this control to which the data is bound."), _
+	<Description("When True, the business object does not manage the read-only state of this control."), _
 	 DefaultValue(False), _
-	 Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor)), _
 	 Category("StrataFrame: Framework Settings")> _
 	 Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get

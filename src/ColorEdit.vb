@@ -13,7 +13,7 @@ Public Class ColorEdit
     Implements IBusinessBindable
 
 #Region " Member Variables "
-    Private _BusinessObject As BusinessLayer
+    Private _BusinessObject As BusinessLayerBase
     Private _BindingField As String = ""
     Private _BindingFormat As String = ""
     ''' <summary>
@@ -76,10 +76,6 @@ Public Class ColorEdit
         End Set
     End Property
 
-    ''' <summary>
-    ''' The value is stored in a BusinessLayer field, so a BusinessLayerBase that is not a
-    ''' BusinessLayer throws InvalidCastException on assignment.
-    ''' </summary>
     Public Property BusinessObject() As Business.BusinessLayerBase Implements IBusinessBindable.BusinessObject
         Get
             Return Me._BusinessObject
@@ -102,10 +98,8 @@ Public Class ColorEdit
     End Property
 
     <System.ComponentModel.DefaultValue(False), _
-     System.ComponentModel.Description("The property on this control to which the data is bound."), _
-     System.ComponentModel.Category("StrataFrame: Framework Settings"), _
-     System.ComponentModel.Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", _
-         GetType(System.Drawing.Design.UITypeEditor))> _
+     System.ComponentModel.Description("When True, the business object does not manage the read-only state of this control."), _
+     System.ComponentModel.Category("StrataFrame: Framework Settings")> _
      Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return Me._IgnoreManageUIReadOnlyState

@@ -287,7 +287,7 @@ Partial Public Class ComboBoxEdit
 
 #Region " Business Binding "
 
-	Private _BusinessObject As BusinessLayer
+	Private _BusinessObject As BusinessLayerBase
 	Private _BindingField As String = ""
 	Private _BindingFormat As String = ""
 	''' <summary>
@@ -382,9 +382,8 @@ Partial Public Class ComboBoxEdit
 	End Property
 
 	<Category("StrataFrame: Framework Settings"), _
-	Description("The property on this control to which the data is bound."), _
-	DefaultValue(False), _
-	Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(UITypeEditor))> _
+	Description("When True, the business object does not manage the read-only state of this control."), _
+	DefaultValue(False)> _
 	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState

@@ -11,11 +11,7 @@ Public Class HyperLinkEdit
 
 #Region " Field Members "
 
-    ''' <summary>
-    ''' Held as BusinessLayer, though the property exposes BusinessLayerBase. The setter casts,
-    ''' so only a BusinessLayer or Nothing can be stored.
-    ''' </summary>
-    Private _BusinessObject As BusinessLayer
+    Private _BusinessObject As BusinessLayerBase
     Private _BindingField As String = ""
     Private _BindingFormat As String = ""
     ''' <summary>
@@ -135,9 +131,7 @@ End Property
                 'Add this control to the list of controls to bind to when the primary is set.
                 Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
             End If
-            ' Value must be a BusinessLayer or Nothing; any other BusinessLayerBase fails this
-            ' cast.
-            _BusinessObject = CType(Value, BusinessLayer)
+            _BusinessObject = Value
         End Set
     End Property
 
@@ -164,8 +158,7 @@ End Property
     ''' </summary>
     <DefaultValue(False)> _
     <Category("StrataFrame: Framework Settings")> _
-       <Description("The property on this control to which the data is bound.")> _
-       <Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
+       <Description("When True, the business object does not manage the read-only state of this control.")> _
        Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState

@@ -10,10 +10,7 @@ Public Class MRUEdit
 
 #Region "Field Members:"
 
-	''' <summary>
-	''' The setter casts to BusinessLayer, so this field holds a BusinessLayer or Nothing.
-	''' </summary>
-	Private _BusinessObject As BusinessLayer
+	Private _BusinessObject As BusinessLayerBase
 	Private _BindingField As String = ""
 	Private _BindingFormat As String = ""
 	''' <summary>
@@ -108,8 +105,7 @@ Public Class MRUEdit
 				'Add this control to the list of controls to bind to when the primary is set.
 				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
 			End If
-			' A BusinessLayerBase that is not a BusinessLayer fails this cast.
-			_BusinessObject = CType(Value, BusinessLayer)
+			_BusinessObject = Value
 		End Set
 	End Property
 
@@ -128,10 +124,9 @@ Public Class MRUEdit
 	''' DefaultValue must equal the field initializer so the default is not written to designer
 	''' code.
 	''' </summary>
-	<Description("The property on this control to which the data is bound.")> _
+	<Description("When True, the business object does not manage the read-only state of this control.")> _
 	<Category("StrataFrame: Framework Settings")> _
 	<DefaultValue(False)> _
-	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
 	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState

@@ -352,7 +352,7 @@ Public Class MaintenanceFormBarManager : Inherits BarManager : Implements VelmeN
             End Try
 
             'Add object to form init management
-            _ParentContainer.AddObjectToInitOnLoad(Me)
+            If _ParentContainer IsNot Nothing Then _ParentContainer.AddObjectToInitOnLoad(Me)
 
         End Set
     End Property

@@ -15,11 +15,7 @@ Public Class MemoEdit
 
 #Region "Field Members:"
 
-	''' <summary>
-	''' Typed BusinessLayer, while the property is BusinessLayerBase. The setter's cast limits
-	''' what can be stored here.
-	''' </summary>
-	Private _BusinessObject As BusinessLayer
+	Private _BusinessObject As BusinessLayerBase
 	Private _BindingField As String = ""
 	Private _BindingFormat As String = ""
 	''' <summary>
@@ -116,8 +112,7 @@ Public Class MemoEdit
 				'Add this control to the list of controls to bind to when the primary is set.
 				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
 			End If
-			' Any BusinessLayerBase that is not a BusinessLayer fails this cast.
-			_BusinessObject = CType(Value, BusinessLayer)
+			_BusinessObject = Value
 		End Set
 	End Property
 
@@ -137,8 +132,7 @@ Public Class MemoEdit
 	''' </summary>
 	<DefaultValue(False)> _
 	<Category("StrataFrame: Framework Settings")> _
-	<Description("The property on this control to which the data is bound.")> _
-	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
+	<Description("When True, the business object does not manage the read-only state of this control.")> _
 	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState

@@ -10,11 +10,7 @@ Public Class MemoExEdit
 
 #Region "Property Members"
 
-	''' <summary>
-	''' BusinessLayer here, BusinessLayerBase on the property. The setter's cast means only a
-	''' BusinessLayer or Nothing lands here.
-	''' </summary>
-	Private _BusinessObject As BusinessLayer
+	Private _BusinessObject As BusinessLayerBase
 	Private _BindingField As String = ""
 	Private _BindingFormat As String = ""
 	''' <summary>
@@ -111,8 +107,7 @@ Public Class MemoExEdit
 				'Add this control to the list of controls to bind to when the primary is set.
 				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
 			End If
-			' This cast fails for a BusinessLayerBase that is not a BusinessLayer.
-			_BusinessObject = CType(Value, BusinessLayer)
+			_BusinessObject = Value
 		End Set
 	End Property
 
@@ -132,8 +127,7 @@ Public Class MemoExEdit
 	''' </summary>
 	<DefaultValue(False)> _
 	<Category("StrataFrame: Framework Settings")> _
-	<Description("The property on this control to which the data is bound.")> _
-	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
+	<Description("When True, the business object does not manage the read-only state of this control.")> _
 	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState

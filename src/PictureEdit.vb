@@ -14,11 +14,7 @@ Public Class PictureEdit
 
 #Region "Field Members:"
 
-	''' <summary>
-	''' Stored as BusinessLayer; the setter casts from BusinessLayerBase, so only a
-	''' BusinessLayer or Nothing gets here.
-	''' </summary>
-	Private _BusinessObject As BusinessLayer
+	Private _BusinessObject As BusinessLayerBase
 	Private _BindingField As String = ""
 	Private _BindingFormat As String = ""
 	''' <summary>
@@ -115,8 +111,7 @@ Public Class PictureEdit
 				'Add this control to the list of controls to bind to when the primary is set.
 				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
 			End If
-			' Any BusinessLayerBase other than a BusinessLayer fails this cast.
-			_BusinessObject = CType(Value, BusinessLayer)
+			_BusinessObject = Value
 		End Set
 	End Property
 
@@ -135,9 +130,8 @@ Public Class PictureEdit
 	''' This must equal the False initializer, so the default is not serialized.
 	''' </summary>
 	<DefaultValue(False)> _
-	<Description("The property on this control to which the data is bound.")> _
+	<Description("When True, the business object does not manage the read-only state of this control.")> _
 	<Category("StrataFrame: Framework Settings")> _
-	<Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor))> _
 	Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
 		Get
 			Return _IgnoreManageUIReadOnlyState

@@ -34,7 +34,7 @@ Public Class PopupContainerEdit
 #Region " Variables "
 
     ' Business Object and Property to Bind To
-    Private _BusinessObject As VelmeNex.StrataFrame.Business.BusinessLayer
+    Private _BusinessObject As VelmeNex.StrataFrame.Business.BusinessLayerBase
     Private _BindingField As String = ""
     Private _BindingFormat As String = ""
     ''' <summary>
@@ -152,11 +152,8 @@ End Property
 
     End Property
 
-    <Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, " & _
-    "VelmeNex StrataFrame Extensibility", _
-    GetType(System.Drawing.Design.UITypeEditor))> _
 <Category("StrataFrame: Framework Settings")> _
-    <Description("The property on this control to which the data is bound.")> _
+    <Description("When True, the business object does not manage the read-only state of this control.")> _
     <DefaultValue(False)> _
 Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get

@@ -39,7 +39,7 @@ Public Class SimpleButton
 #Region " Variables "
 
     ' Business Object and Property to Bind To
-    Private _BusinessObject As VelmeNex.StrataFrame.Business.BusinessLayer
+    Private _BusinessObject As VelmeNex.StrataFrame.Business.BusinessLayerBase
     Private _BindingField As String = ""
     Private _BindingFormat As String = ""
     ''' <summary>
@@ -149,10 +149,7 @@ Public Class SimpleButton
 
     End Property
 
-    <Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, " & _
-    "VelmeNex StrataFrame Extensibility", _
-    GetType(System.Drawing.Design.UITypeEditor))> _
-    <Description("The property on this control to which the data is bound.")> _
+    <Description("When True, the business object does not manage the read-only state of this control.")> _
     <DefaultValue(False)> _
     <Category("StrataFrame: Framework Settings")> _
 Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState

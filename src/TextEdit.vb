@@ -12,7 +12,7 @@ Public Class TextEdit
 
 #Region " Member Variables "
 
-    Private _BusinessObject As BusinessLayer
+    Private _BusinessObject As BusinessLayerBase
     Private _BindingField As String = ""
     Private _BindingFormat As String = ""
     Private _BindingProperty As String = "Text"
@@ -95,9 +95,7 @@ Public Class TextEdit
             If Me.DesignMode = False AndAlso Not Value Is Nothing Then
                 Value.AddToListOfBoundControls(Me)
             End If
-            ' Value must be Nothing or a BusinessLayer. Any other BusinessLayerBase makes this
-            ' cast throw, after registration has already run.
-            _BusinessObject = CType(Value, VelmeNex.StrataFrame.Business.BusinessLayer)
+            _BusinessObject = Value
         End Set
     End Property
 
@@ -112,8 +110,7 @@ Public Class TextEdit
 
     <System.ComponentModel.DefaultValue(False), _
     System.ComponentModel.Category("StrataFrame: Framework Settings"), _
-    System.ComponentModel.Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor)), _
-    System.ComponentModel.Description("The property on this control to which the data is bound.")> _
+    System.ComponentModel.Description("When True, the business object does not manage the read-only state of this control.")> _
     Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState

@@ -12,7 +12,7 @@ Public Class TimeEdit
 
 #Region " Member Variables "
 
-    Private _BusinessObject As BusinessLayer
+    Private _BusinessObject As BusinessLayerBase
     Private _BindingField As String = ""
     Private _BindingFormat As String = ""
     ''' <summary>
@@ -98,9 +98,7 @@ Public Class TimeEdit
             If Me.DesignMode = False AndAlso Not Value Is Nothing Then
                 Value.AddToListOfBoundControls(Me)
             End If
-            ' Value must be Nothing or a BusinessLayer. Any other BusinessLayerBase makes this
-            ' cast throw, after registration has already run.
-            _BusinessObject = CType(Value, VelmeNex.StrataFrame.Business.BusinessLayer)
+            _BusinessObject = Value
         End Set
     End Property
 
@@ -115,8 +113,7 @@ Public Class TimeEdit
 
     <System.ComponentModel.DefaultValue(False), _
     System.ComponentModel.Category("StrataFrame: Framework Settings"), _
-    System.ComponentModel.Editor("VelmeNex.StrataFrame.Extensibility.BindingPropertyEditor, VelmeNex StrataFrame Extensibility", GetType(System.Drawing.Design.UITypeEditor)), _
-    System.ComponentModel.Description("The property on this control to which the data is bound.")> _
+    System.ComponentModel.Description("When True, the business object does not manage the read-only state of this control.")> _
     Public Property IgnoreManageUIReadOnlyState() As Boolean Implements IBusinessBindable.IgnoreManageUIReadOnlyState
         Get
             Return _IgnoreManageUIReadOnlyState

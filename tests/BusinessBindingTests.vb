@@ -25,6 +25,15 @@ Public Class BusinessBindingTests
         Return bo
     End Function
 
+    ''' <summary>
+    ''' A business object that derives from BusinessLayerBase but not from BusinessLayer.
+    ''' </summary>
+    Public Class OtherBusinessObject
+        Inherits BusinessLayerBase
+        Public Overrides Sub AddToListOfBoundControls(ByVal Control As IBusinessBindable)
+        End Sub
+    End Class
+
     <Fact>
     Public Sub J1_EachEditorShowsItsFieldWritesBackAndFollowsTheRecord()
         Dim combo As New DevEx.ComboBoxEdit
@@ -66,6 +75,9 @@ Public Class BusinessBindingTests
             Using form As New BaseForm
                 form.Controls.Add(control)
                 bindable.BindingField = field
+                Dim other As New OtherBusinessObject
+                bindable.BusinessObject = other
+                Assert.Same(other, bindable.BusinessObject)
                 bindable.BusinessObject = bo
                 form.Show()
                 Dim name As String = control.GetType().Name
