@@ -112,7 +112,7 @@ Public Class DateEdit
 			' Registers with the business object only at run time and only for a non-null
 			' value. In the designer, the field is just stored.
 			If Not Me.DesignMode AndAlso Not Value Is Nothing Then
-				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
+				Value.AddToListOfBoundControls(Me)
 			End If
 			Me._BusinessObject = Value
 		End Set

@@ -110,7 +110,7 @@ Public Class MemoEdit
 			' designer just keeps the value.
 			If Not (Me.DesignMode) AndAlso Value IsNot Nothing Then
 				'Add this control to the list of controls to bind to when the primary is set.
-				Value.AddToListOfBoundControls(CType(Me, IBusinessBindable))
+				Value.AddToListOfBoundControls(Me)
 			End If
 			_BusinessObject = Value
 		End Set
