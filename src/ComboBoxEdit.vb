@@ -27,7 +27,7 @@ Partial Public Class ComboBoxEdit
 	Private _IsDataBound As Boolean = False
 	Private _Loaded As Boolean = False
 	Private _PopulationEnumName As String = ""
-	Private _PopulationType As ListPopulationType = 0
+	Private _PopulationType As ListPopulationType = ListPopulationType.BusinessObject
 	Private _PopulationDataSourceSettings As ListPopulationSettings = Nothing
 	Private _EnumItemsToOmit() As String = New String() {}
 	Private _EnumSeparatePascalCase As Boolean = False
@@ -197,7 +197,7 @@ Partial Public Class ComboBoxEdit
 
 	Private Function IListControl_ShouldSerializeEnumItemsToOmit() As Boolean Implements IListControl.ShouldSerializeEnumItemsToOmit
 		' These pairs keep default values out of designer code. Examples are an empty omit
-		' list, an empty top-most item, Ascending order and population type 0.
+		' list, an empty top-most item, Ascending order and population type BusinessObject.
 		Return Me._EnumItemsToOmit.Length > 0
 	End Function
 
@@ -222,11 +222,11 @@ Partial Public Class ComboBoxEdit
 	End Sub
 
 	Private Function IListControl_ShouldSerializePopulationType() As Boolean Implements IListControl.ShouldSerializePopulationType
-		Return Me._PopulationType <> 0
+		Return Me._PopulationType <> ListPopulationType.BusinessObject
 	End Function
 
 	Private Sub IListControl_ResetPopulationType() Implements IListControl.ResetPopulationType
-		Me._PopulationType = 0
+		Me._PopulationType = ListPopulationType.BusinessObject
 	End Sub
 	Private Function ShouldSerializePopulationDataSourceSettings() As Boolean
 		Return Not Me._PopulationDataSourceSettings Is Nothing
