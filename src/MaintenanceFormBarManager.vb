@@ -453,10 +453,7 @@ Public Class MaintenanceFormBarManager : Inherits BarManager : Implements VelmeN
     Private Sub HandleEditingStateChanged(ByVal e As EditingStateChangedEventArgs) Handles _ParentForm.FormEditingStateChanged
 
         'Define new record settings
-        Dim CountAdd As Integer = -1
-        Dim CountEditableBusinessObjects As Integer = 0
         Dim oBusinessObject As BusinessLayer
-        Dim oNavigatedEvent As BusinessNavigatedPosition = BusinessNavigatedPosition.Middle
         Dim NewEnabled As Boolean = False
         Dim BrowseEnabled As Boolean = False
         Dim DeleteEnabled As Boolean = False
