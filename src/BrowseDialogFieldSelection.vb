@@ -25,7 +25,7 @@ Public Class BrowseDialogFieldSelection
     ''' clones of it as given, not regrouped.
     ''' </summary>
     Public Sub LoadSelectionFields(ByVal OriginalFields As SearchFieldCollection, ByVal CurrentFields As SearchFieldCollection)
-        Dim nMask As CheckState
+        Dim nCheckState As CheckState
 
         ' Nothing keeps the previous originals, which is how reset reuses them, so the first call
         ' must supply them.
@@ -42,11 +42,11 @@ Public Class BrowseDialogFieldSelection
 
         For Each oSearchField As SearchFieldItem In CurrentFields
             If oSearchField.Visible Then
-                nMask = CheckState.Checked
+                nCheckState = CheckState.Checked
             Else
-                nMask = CheckState.Unchecked
+                nCheckState = CheckState.Unchecked
             End If
-            lstFields.Items.Add(oSearchField.FieldLabelText.Replace(":", ""), nMask)
+            lstFields.Items.Add(oSearchField.FieldLabelText.Replace(":", ""), nCheckState)
 
             _FieldNames.Add(oSearchField.FieldName)
         Next
@@ -88,16 +88,16 @@ Public Class BrowseDialogFieldSelection
 
     Private Sub MoveListItem(ByVal MoveUp As Boolean)
         Dim nCurrentIndex As Integer = lstFields.SelectedIndex
-        Dim nNewIndex As Integer = -1
+        Dim nOffset As Integer = -1
         Dim oItemCollection As New DevExpress.XtraEditors.Controls.CheckedListBoxItemCollection
         Dim sFieldName As String = ""
         Dim oListItem As DevExpress.XtraEditors.Controls.CheckedListBoxItem
         Dim oSelectedItem As DevExpress.XtraEditors.Controls.CheckedListBoxItem
 
         If MoveUp Then
-            nNewIndex = -1
+            nOffset = -1
         Else
-            nNewIndex = 1
+            nOffset = 1
         End If
 
         lstFields.BeginUpdate()
@@ -117,15 +117,15 @@ Public Class BrowseDialogFieldSelection
 
         ' Moving index 2 up inserts at 1, and the button states keep the target within 0 to Count
         ' - 1.
-        oItemCollection.Insert(nCurrentIndex + nNewIndex, oSelectedItem)
-        _FieldNames.Insert(nCurrentIndex + nNewIndex, sFieldName)
+        oItemCollection.Insert(nCurrentIndex + nOffset, oSelectedItem)
+        _FieldNames.Insert(nCurrentIndex + nOffset, sFieldName)
 
         lstFields.Items.Clear()
         For Each oListItem In oItemCollection
             lstFields.Items.Add(oListItem.Value, oListItem.CheckState, oListItem.Enabled)
         Next
 
-        lstFields.SelectedIndex = nCurrentIndex + nNewIndex
+        lstFields.SelectedIndex = nCurrentIndex + nOffset
         RebuildAdjustedSearchFields()
 
         lstFields.EndUpdate()
@@ -143,7 +143,7 @@ Public Class BrowseDialogFieldSelection
 
         ' Two passes put checked fields first and unchecked fields after, each keeping list order:
         ' A (checked), B, C (checked) gives A, C, B.
-        For nTry As Integer = 0 To 1
+        For nPass As Integer = 0 To 1
 
             For nItem = 0 To _FieldNames.Count - 1
 
@@ -157,7 +157,7 @@ Public Class BrowseDialogFieldSelection
                 oNewSearchField.Visible = (oListItem.CheckState = CheckState.Checked)
 
                 'visible fields are added on the first pass, hidden fields on the second
-                If (nTry = 0 AndAlso oNewSearchField.Visible) OrElse (nTry = 1 AndAlso Not oNewSearchField.Visible) Then
+                If (nPass = 0 AndAlso oNewSearchField.Visible) OrElse (nPass = 1 AndAlso Not oNewSearchField.Visible) Then
                     _AdjustedSearchFields.Add(oNewSearchField)
                 End If
 
